@@ -35,8 +35,8 @@ Public Class DAL_StopPaymentCheque : Inherits MarshalByRefObject
     Dim strLogDtTime As String
 
     Dim objBSyGen As WELNONO.WELNONOGEN.clsWELNONOGEN = New WELNONO.WELNONOGEN.clsWELNONOGEN
-    Dim objdb As TTDataAccess.DataAccess = New TTDataAccess.DataAccess
-    Dim objTxn As TTDataAccess.DAComCon = New TTDataAccess.DAComCon
+    Dim objdb As TTDataAccess.FRW.TTDataAccess.DataAccess = New TTDataAccess.FRW.TTDataAccess.DataAccess
+    Dim objTxn As TTDataAccess.FRW.TTDataAccess.DAComCon = New TTDataAccess.FRW.TTDataAccess.DAComCon
     Dim objTTDepr As TTDeveloper.StrManip = New TTDeveloper.StrManip
     Dim objXMLMsg As TTXMLMessage.clsXMLMessage = New TTXMLMessage.clsXMLMessage
     Dim objBConfg As CBS_Config.CBS_Config = New CBS_Config.CBS_Config

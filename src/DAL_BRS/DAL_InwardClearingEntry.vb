@@ -28,8 +28,8 @@ Public Class DAL_InwardClearingEntry  : Inherits MarshalByRefObject
     Dim objBConfg As CBS_Config.CBS_Config = New CBS_Config.CBS_Config
     Dim objXMLMsg As TTXMLMessage.clsXMLMessage = New TTXMLMessage.clsXMLMessage
     Dim objTheDll As TTDeveloper.StrManip = New TTDeveloper.StrManip
-    Dim objdb As TTDataAccess.DataAccess = New TTDataAccess.DataAccess
-    Dim objTxn As TTDataAccess.DAComCon = New TTDataAccess.DAComCon
+    Dim objdb As TTDataAccess.FRW.TTDataAccess.DataAccess = New TTDataAccess.FRW.TTDataAccess.DataAccess
+    Dim objTxn As TTDataAccess.FRW.TTDataAccess.DAComCon = New TTDataAccess.FRW.TTDataAccess.DAComCon
     Dim objbr As BRValidation.ClsBRValidation = New BRValidation.ClsBRValidation
 
     ''' <summary>
@@ -41,7 +41,7 @@ Public Class DAL_InwardClearingEntry  : Inherits MarshalByRefObject
         Try
             P_CnStr = objBConfg.GetCnStr
             P_strType = objBConfg.GetDBType
-            objdb = New TTDataAccess.DataAccess
+            objdb = New TTDataAccess.FRW.TTDataAccess.DataAccess
             objdb.propDBType = CInt(P_strType)
 
         Catch ex As Exception
@@ -85,7 +85,7 @@ Public Class DAL_InwardClearingEntry  : Inherits MarshalByRefObject
             Dim adpt As SqlClient.SqlDataAdapter
             Dim cmd As SqlClient.SqlCommand
             Dim Cn As SqlClient.SqlConnection
-            Cn = New SqlClient.SqlConnection("Data Source=webserver.example;Initial Catalog=Banksys_ZALVENO;user id=sa;pwd=<password>")
+            Cn = New SqlClient.SqlConnection(P_CnStr)
             cmd = New SqlClient.SqlCommand()
             cmd.Connection = Cn
             cmd.CommandType = CommandType.StoredProcedure

@@ -29,8 +29,8 @@ Public Class DAL_StrikeBlockingOrUnblocking : Inherits MarshalByRefObject
     Dim objBConfg As CBS_Config.CBS_Config = New CBS_Config.CBS_Config
     Dim objXMLMsg As TTXMLMessage.clsXMLMessage = New TTXMLMessage.clsXMLMessage
     Dim objTheDll As TTDeveloper.StrManip = New TTDeveloper.StrManip
-    Dim objdb As TTDataAccess.DataAccess = New TTDataAccess.DataAccess
-    Dim objTxn As TTDataAccess.DAComCon = New TTDataAccess.DAComCon
+    Dim objdb As TTDataAccess.FRW.TTDataAccess.DataAccess = New TTDataAccess.FRW.TTDataAccess.DataAccess
+    Dim objTxn As TTDataAccess.FRW.TTDataAccess.DAComCon = New TTDataAccess.FRW.TTDataAccess.DAComCon
     Dim objbr As BRValidation.ClsBRValidation = New BRValidation.ClsBRValidation
     Dim Result As Integer
 
@@ -42,7 +42,7 @@ Public Class DAL_StrikeBlockingOrUnblocking : Inherits MarshalByRefObject
         Try
             P_CnStr = objBConfg.GetCnStr
             P_strType = objBConfg.GetDBType
-            objdb = New TTDataAccess.DataAccess
+            objdb = New TTDataAccess.FRW.TTDataAccess.DataAccess
             objdb.propDBType = CInt(P_strType)
 
         Catch ex As Exception
