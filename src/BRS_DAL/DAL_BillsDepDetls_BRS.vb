@@ -84,6 +84,7 @@ Public Class DAL_BillsDepDetls_BRS
     Public Function FnBRS_sBillsPayAcc_sel(ByVal strunqid As String, ByVal strxml As String)
         Try
             DSObj = New DataSet
+            ReDim StrRet(2)
             colParam = New Collection
             colParamName = New Collection
 
@@ -105,8 +106,6 @@ Public Class DAL_BillsDepDetls_BRS
                     StrRet(1) = objTTDepr.FnDSToXML(DSObj)
                     Return StrRet
                 Else
-                    ' Slot 1 is left as it was, so it may still hold an earlier call's XML. Read
-                    ' it only when slot 0 is "1".
                     StrRet(0) = "-1"
                     Return StrRet
                 End If

@@ -82,6 +82,7 @@ Public Class DAL_BillsEnty_EMP
     Public Function FnBRS_sBillsPayAcc_sel(ByVal strunqid As String, ByVal strxml As String)
         Try
             DSObj = New DataSet
+            ReDim StrRet(2)
             colParam = New Collection
             colParamName = New Collection
 
@@ -103,8 +104,6 @@ Public Class DAL_BillsEnty_EMP
                     StrRet(1) = objTTDepr.FnDSToXML(DSObj)
                     Return StrRet
                 Else
-                    ' Slot 1 is left as it was, so it may still hold an earlier call's XML. Read
-                    ' it only when slot 0 is "1".
                     StrRet(0) = "-1"
                     Return StrRet
                 End If

@@ -63,6 +63,7 @@ Public Class DAL_owclearing : Inherits MarshalByRefObject
 
         Try
             DSObj = New DataSet
+            ReDim StrRet(2)
             colParam = New Collection
             colParamName = New Collection
             colParam.Add(strxml)
@@ -77,8 +78,6 @@ Public Class DAL_owclearing : Inherits MarshalByRefObject
                     StrRet(1) = objTTDepr.FnDSToXML(DSObj)
                     Return StrRet
                 Else
-                    ' StrRet is a field, so on this path slot 1 still holds whatever an earlier
-                    ' call on this instance left there.
                     StrRet(0) = "-1"
                     Return StrRet
                 End If

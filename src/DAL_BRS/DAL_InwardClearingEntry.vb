@@ -96,7 +96,7 @@ Public Class DAL_InwardClearingEntry  : Inherits MarshalByRefObject
             ExecuteDataset = New DataSet
             adpt.Fill(ExecuteDataset)
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
 

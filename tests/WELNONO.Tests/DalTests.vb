@@ -61,6 +61,15 @@ Public Class DalTests
 
         Dim products = dal.ExecuteDataset().Tables(0).Rows.Cast(Of DataRow)()
         Assert.Equal({"BP", "SB"}, products.Select(Function(r) CStr(r("product_code"))))
+
+        Dim domain = NewDomain(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Unreachable.config"))
+        Try
+            Dim remote As Object = domain.CreateInstanceAndUnwrap(dal.GetType().Assembly.FullName, dal.GetType().FullName)
+            remote.FnInitComp()
+            Assert.Throws(Of SqlClient.SqlException)(Sub() remote.ExecuteDataset())
+        Finally
+            AppDomain.Unload(domain)
+        End Try
     End Sub
 
     <Theory>
