@@ -68,7 +68,7 @@ Public Class DAL_owclearing : Inherits MarshalByRefObject
             colParamName = New Collection
             colParam.Add(strxml)
             colParamName.Add("@p_strxml")
-            DSObj = objTxn.FuncSPRtnDS(strunqid, "BRS_sBillsPayAcc_sel", CType(colParam, Collection))
+            DSObj = objTxn.FuncSPRtnDS(strunqid, "BRS_sBillsPayAcc_sel", colParam)
             p_Result = 0
           
             If Not DSObj.Tables.Count = 0 Then
