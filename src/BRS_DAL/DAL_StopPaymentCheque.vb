@@ -4,8 +4,8 @@ Imports TTDataAccess.FRW
 
 Namespace BRS_DAL
 ''' <summary>
-''' Data access for stop-payment of cheques. Unlike most sibling classes it has no FnInitComp, and
-''' it only exposes the two schema properties.
+''' Data access for stop-payment of cheques. Like the other BRS_DAL classes it has no FnInitComp,
+''' and it only exposes the two schema properties.
 ''' </summary>
 Public Class DAL_StopPaymentCheque : Inherits MarshalByRefObject
     Dim DSObj As DataSet

@@ -3,8 +3,8 @@ Imports TTDataAccess.FRW
 
 Namespace BRS_DAL
 ''' <summary>
-''' Outward clearing data access. Its namespace is BRS_DAL, not DAL_BRS as in most classes here, so
-''' imports must match.
+''' Outward clearing data access. Its namespace is BRS_DAL, like the bills classes, not DAL_BRS as
+''' in DAL_OWClrEntry and the other clearing-entry classes, so imports must match.
 ''' </summary>
 Public Class DAL_owclearing : Inherits MarshalByRefObject
 
